@@ -64,7 +64,7 @@ Module modSchedule
         Dim outputSegment As String
         Dim sFrequency As String = ""
         Dim sInterval As String = ""
-        ' Input is "Frequency;Interval" pairs joined by "|", e.g. "Minute;5|Day;08:00". Unknown
+        ' Input is "Frequency;Interval" pairs joined by "|", e.g. "ByMinute;5|Daily;08:00". Unknown
         ' frequencies add no segment.
         For Each combo As String In sInput1.Split({"|"c})  ' | this symbol demarks each freq;schedule schedule pair
             outputSegment = ""
@@ -75,8 +75,8 @@ Module modSchedule
                 sInterval = parts(1)
                 Select Case sFrequency
                     ' Frequencies match only the exact, case-sensitive enum member name, so
-                    ' "minute;5" falls through every Case and produces no text.
-                    Case Schedule.EventTimeBase.Second.ToString
+                    ' "byminute;5" falls through every Case and produces no text.
+                    Case Schedule.EventTimeBase.BySecond.ToString
                         outputSegment = "Every "
                         ' Only the exact text "1" is singular, so "01" reads "Every 01 Seconds".
                         If sInterval = "1" Then
@@ -85,7 +85,7 @@ Module modSchedule
                             outputSegment &= sInterval & " Seconds"
                         End If
 
-                    Case Schedule.EventTimeBase.Minute.ToString
+                    Case Schedule.EventTimeBase.ByMinute.ToString
                         outputSegment = "Every "
                         If sInterval = "1" Then
                             outputSegment &= "Minute"
@@ -93,7 +93,7 @@ Module modSchedule
                             outputSegment &= sInterval & " Minutes"
                         End If
 
-                    Case Schedule.EventTimeBase.Hour.ToString
+                    Case Schedule.EventTimeBase.Hourly.ToString
                         outputSegment = "Every "
                         If sInterval = "1" Then
                             outputSegment &= "Hour"
@@ -101,10 +101,10 @@ Module modSchedule
                             outputSegment &= sInterval & " Hours"
                         End If
 
-                    Case Schedule.EventTimeBase.Day.ToString
+                    Case Schedule.EventTimeBase.Daily.ToString
                         outputSegment = "Daily at " & sInterval
 
-                    Case Schedule.EventTimeBase.Week.ToString
+                    Case Schedule.EventTimeBase.Weekly.ToString
                         Dim intervals() As String = sInterval.Split({","c})
                         If intervals.Length > 1 Then ' day of the week and then the time
                             ' "1,08:00" reads "Weekly on Monday at 08:00". A day outside 0 to 6
@@ -114,7 +114,7 @@ Module modSchedule
                             outputSegment = "Weekly at " & sInterval
                         End If
 
-                    Case Schedule.EventTimeBase.Month.ToString
+                    Case Schedule.EventTimeBase.Monthly.ToString
                         Dim intervals() As String = sInterval.Split({","c})
                         If intervals.Length > 1 Then
                             ' "2,06:00" reads "Every Month on the 2nd at 06:00". Only the first
@@ -198,28 +198,28 @@ Module modSchedule
                     sFrequency = parts(0)
                     sInterval = parts(1)
                     Select Case sFrequency
-                        Case Schedule.EventTimeBase.Second.ToString
-                            ' Second, Minute and Hour become a TimeSpan, and CInt throws on
+                        Case Schedule.EventTimeBase.BySecond.ToString
+                            ' BySecond, ByMinute and Hourly become a TimeSpan, and CInt throws on
                             ' non-numeric interval text. Values past 59 carry over, e.g.
-                            ' "Minute;90" gives 01:30:00.
-                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Second, New Schedule.ScheduledTime(Schedule.EventTimeBase.Second, New TimeSpan(0, 0, CInt(sInterval))), sInterval))
+                            ' "ByMinute;90" gives 01:30:00.
+                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.BySecond, New Schedule.ScheduledTime(Schedule.EventTimeBase.BySecond, New TimeSpan(0, 0, CInt(sInterval))), sInterval))
 
-                        Case Schedule.EventTimeBase.Minute.ToString
-                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Minute, New Schedule.ScheduledTime(Schedule.EventTimeBase.Minute, New TimeSpan(0, CInt(sInterval), 0)), sInterval))
+                        Case Schedule.EventTimeBase.ByMinute.ToString
+                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.ByMinute, New Schedule.ScheduledTime(Schedule.EventTimeBase.ByMinute, New TimeSpan(0, CInt(sInterval), 0)), sInterval))
 
-                        Case Schedule.EventTimeBase.Hour.ToString
-                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Hour, New Schedule.ScheduledTime(Schedule.EventTimeBase.Hour, New TimeSpan(CInt(sInterval), 0, 0)), sInterval))
+                        Case Schedule.EventTimeBase.Hourly.ToString
+                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Hourly, New Schedule.ScheduledTime(Schedule.EventTimeBase.Hourly, New TimeSpan(CInt(sInterval), 0, 0)), sInterval))
 
-                        Case Schedule.EventTimeBase.Day.ToString
-                            ' Day, Week and Month pass the raw frequency name and interval text
+                        Case Schedule.EventTimeBase.Daily.ToString
+                            ' Daily, Weekly and Monthly pass the raw frequency name and interval text
                             ' rather than a TimeSpan.
-                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Day, New Schedule.ScheduledTime(sFrequency, sInterval), sInterval))
+                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Daily, New Schedule.ScheduledTime(sFrequency, sInterval), sInterval))
 
-                        Case Schedule.EventTimeBase.Week.ToString
-                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Week, New Schedule.ScheduledTime(sFrequency, sInterval), sInterval))
+                        Case Schedule.EventTimeBase.Weekly.ToString
+                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Weekly, New Schedule.ScheduledTime(sFrequency, sInterval), sInterval))
 
-                        Case Schedule.EventTimeBase.Month.ToString
-                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Month, New Schedule.ScheduledTime(sFrequency, sInterval), sInterval))
+                        Case Schedule.EventTimeBase.Monthly.ToString
+                            scheduleList.Add(New FrequencyScheduledTimePair(Schedule.EventTimeBase.Monthly, New Schedule.ScheduledTime(sFrequency, sInterval), sInterval))
 
                     End Select
                 End If
