@@ -160,7 +160,7 @@ Public Class frmScheduledInterval
   ''' <summary>
   ''' Rebuilds m_sOutput from every row as "Frequency;Interval|Frequency;Interval", for example
   ''' "Daily;08:30|Weekly;2,09:00". Rows with no time text are skipped. Returns False if any row
-  ''' with text fails.
+  ''' with text fails, and leaves that row out.
   ''' </summary>
   Public Function UpdateAuditIntervals() As Boolean
     Dim bChanged As Boolean = False
@@ -180,6 +180,7 @@ Public Class frmScheduledInterval
       Dim sInterval As String = ""
       If txtTime.Text <> "" Then
         Dim testsch As Schedule.ScheduledTime = Nothing
+        Dim bRowValid As Boolean = True
         Try
           Select Case sFrequency
             Case "BySecond"
@@ -216,13 +217,15 @@ Public Class frmScheduledInterval
               m_dtPreviousRun = testsch.NextRunTime(Now - TimeSpan.FromDays(Date.DaysInMonth(Now.Year, Now.Month)), False)
 
             Case Else
-              bAllvalid = False
+              bRowValid = False
           End Select
         Catch ex As Exception
-          bAllvalid = False
+          bRowValid = False
         End Try
 
-        If bAllvalid Then
+        If Not bRowValid Then
+          bAllvalid = False
+        Else
           bChanged = True
           m_sOutput &= sFrequency & ";" & sInterval & "|"
         End If

@@ -77,12 +77,17 @@ Public Class DialogTests
         values.Add(frm.txtOutput.Text)
         txtTime.Text = "abc"
         values.Add(frm.UpdateAuditIntervals().ToString & "," & frm.txtOutput.Text)
+        ' A later valid row still counts.
+        frm.btnAddPanel.PerformClick()
+        Child(Row(frm, 1), "cboAuditFrequency").Text = "Daily"
+        Child(Row(frm, 1), "txtAuditTime").Text = "09:00"
+        values.Add(frm.txtOutput.Text)
         cboFrequency.Text = "Daily"
         txtTime.Text = "25:00"
         values.Add(frm.UpdateAuditIntervals().ToString)
       End Sub)
     Assert.Equal({"True,False,Time", "False", "Weekly on Tuesday at 08:00", "False,True", "# Seconds", "# Minutes",
-                  "Every 5 Minutes", "False,", "False"}, values)
+                  "Every 5 Minutes", "False,", "Daily at 09:00", "False"}, values)
   End Sub
 
   <Fact>
