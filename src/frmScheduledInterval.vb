@@ -223,11 +223,11 @@ Public Class frmScheduledInterval
           bRowValid = False
         End Try
 
-        If Not bRowValid Then
-          bAllvalid = False
-        Else
+        If bRowValid Then
           bChanged = True
           m_sOutput &= sFrequency & ";" & sInterval & "|"
+        Else
+          bAllvalid = False
         End If
       End If
     Next
