@@ -246,6 +246,7 @@ Public Class frmScheduledInterval
     ' The button's parent is the row and the row's parent is the flow panel. This depends on the
     ' button staying a direct child of the row.
     ctrl.Parent.Parent.Controls.Remove(ctrl.Parent)
+    ctrl.Parent.Dispose()
     UpdateAuditIntervals()
   End Sub
 
@@ -268,7 +269,12 @@ Public Class frmScheduledInterval
   End Sub
 
   Private Sub btnClear_Click(sender As Object, e As EventArgs) Handles btnClear.Click
+    Dim rows() As Control = FlowLayoutPanel1.Controls.Cast(Of Control).ToArray
     FlowLayoutPanel1.Controls.Clear()
+    ' The rows are all clones, so none is needed again.
+    For Each pnt As Control In rows
+      pnt.Dispose()
+    Next
     ' Clearing always leaves one empty row.
     LoadNewFrequencyAndIntervalValue(Nothing)
     UpdateAuditIntervals()
