@@ -56,8 +56,8 @@ Module modSchedule
         End Property
     End Class
 
-    Public Function BuildReadableIntervalString(sInput1 As String) As String ' broken down, used for summary reports
-        If String.IsNullOrEmpty(sInput1) Then
+    Public Function BuildReadableIntervalString(sIntervalString As String) As String ' broken down, used for summary reports
+        If String.IsNullOrEmpty(sIntervalString) Then
             Return ""
         End If
         Dim outputString As String = ""
@@ -66,7 +66,7 @@ Module modSchedule
         Dim sInterval As String = ""
         ' Input is "Frequency;Interval" pairs joined by "|", e.g. "ByMinute;5|Daily;08:00". Unknown
         ' frequencies add no segment.
-        For Each combo As String In sInput1.Split({"|"c})  ' | this symbol demarks each freq;schedule schedule pair
+        For Each combo As String In sIntervalString.Split({"|"c})  ' | this symbol demarks each freq;schedule pair
             outputSegment = ""
             Dim parts() As String = combo.Split({";"c})
             ' A pair without ";" is dropped, and text after a second ";" is ignored.
@@ -191,7 +191,7 @@ Module modSchedule
         Dim sInterval As String = ""
         If String.IsNullOrEmpty(sIntervalString) Then Return Nothing
 
-        For Each combo As String In sIntervalString.Split({"|"c})  ' | this symbol demarks each freq;schedule schedule pair
+        For Each combo As String In sIntervalString.Split({"|"c})  ' | this symbol demarks each freq;schedule pair
             If Not String.IsNullOrEmpty(sIntervalString) Then
                 Dim parts() As String = combo.Split({";"c})
                 If parts.Length > 1 Then
@@ -238,7 +238,7 @@ Module modSchedule
         Dim sInterval As String = ""
         If String.IsNullOrEmpty(sIntervalString) Then Return Nothing
 
-        For Each combo As String In sIntervalString.Split({"|"c})  ' | this symbol demarks each freq;schedule schedule pair
+        For Each combo As String In sIntervalString.Split({"|"c})  ' | this symbol demarks each freq;schedule pair
             If Not String.IsNullOrEmpty(sIntervalString) Then
                 Dim parts() As String = combo.Split({";"c})
                 If parts.Length > 1 Then
