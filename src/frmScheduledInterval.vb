@@ -94,7 +94,7 @@ Public Class frmScheduledInterval
 
       Select Case val.Frequency
         Case Schedule.EventTimeBase.BySecond, Schedule.EventTimeBase.ByMinute, Schedule.EventTimeBase.Hourly, Schedule.EventTimeBase.Daily
-          txtTime.Text = val.Interval.ToString
+          txtTime.Text = val.Interval
 
         Case Schedule.EventTimeBase.Weekly
           Dim splitvals() As String = val.Interval.Split(","c)
@@ -169,12 +169,8 @@ Public Class frmScheduledInterval
     For Each pnt As Panel In FlowLayoutPanel1.Controls
       Dim cboFrequency As ComboBox = FindControlChild("cboAuditFrequency", pnt)
       Dim cboDayOfWeek As ComboBox = FindControlChild("cboAuditDayofWeek", pnt)
-      Dim lblDayOfWeek As Label = FindControlChild("lblAuditDayofWeek", pnt)
       Dim cboDayOfMonth As ComboBox = FindControlChild("cboAuditDayofMonth", pnt)
-      Dim lblDayOfMonth As Label = FindControlChild("lblAuditDayofMonth", pnt)
       Dim txtTime As TextBox = FindControlChild("txtAuditTime", pnt)
-      Dim lblAuditTime As Label = FindControlChild("lblAuditTime", pnt)
-      Dim lblAuditFrequency As Label = FindControlChild("lblAuditFrequency", pnt)
 
       Dim sFrequency As String = cboFrequency.Text
       Dim sInterval As String = ""
